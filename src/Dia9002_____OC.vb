@@ -173,8 +173,9 @@ Public Class Dia_商品検索OC
         Dim hParam3 As New System.Data.SqlClient.SqlParameter("@カナ名称", "%" & txt_名称.Text & "%")
         Dim hParam4 As New System.Data.SqlClient.SqlParameter("@商品情報1", "%" & txt_名称.Text & "%")
         Dim hParam5 As New System.Data.SqlClient.SqlParameter("@商品情報2", "%" & txt_名称.Text & "%")
-        ' The maker filter is sent as the raw text of the box.
-        Dim hParam6 As New System.Data.SqlClient.SqlParameter("@メーカー", txt_メーカー.Text)
+        ' The maker filter is sent as a number. Text that is not a number is sent as NULL and matches no product.
+        Dim dblMaker As Double
+        Dim hParam6 As New System.Data.SqlClient.SqlParameter("@メーカー", If(IsNumericEx(txt_メーカー.Text, dblMaker), CObj(dblMaker), DBNull.Value))
 
         sqlCmd.Parameters.Add(hParam)
         sqlCmd.Parameters.Add(hParam2)
@@ -447,7 +448,7 @@ Public Class Dia_商品検索OC
             Select Case sender.name
                 Case "txt_メーカー"
                     'メーカー
-                    If (IsNumericEx(sender.Text, num) And (0 < sender.TextLength)) Then
+                    If (IsNumericEx(sender.Text, num) And (0 < sender.TextLength)) AndAlso num = Int(num) Then
                         Get_メーカー名(sender.Text, Me.lbl_メーカー名)
                     Else
                         Me.lbl_メーカー名.Text = String.Empty

@@ -1,6 +1,6 @@
 ' A stand-in for Microsoft SQL Server, which can't be had here: a small TDS server on 127.0.0.1 that
 ' answers System.Data.SqlClient (PRELOGIN without encryption, LOGIN7 with any SQL login, SQL batches
-' and sp_executesql with nvarchar and int parameters) and hands the SQL to one in-memory SQLite
+' and sp_executesql with nvarchar, int and float parameters) and hands the SQL to one in-memory SQLite
 ' database. The only T-SQL it translates is ISNULL( to SQLite's IFNULL(.
 ' Usage: SqlServerStandIn PORT [file.sql ...]   (the .sql files are run at start, in order)
 Module Program
@@ -140,6 +140,9 @@ Module Program
                         Case 4 : value = r.ReadInt32()
                         Case Else : value = r.ReadInt64()
                     End Select
+                Case &H6D                                      'FLTN: max length, length
+                    r.ReadByte()
+                    value = If(r.ReadByte() = 0, Nothing, CObj(r.ReadDouble()))
                 Case Else
                     Throw New NotSupportedException("parameter type of " & name)
             End Select
