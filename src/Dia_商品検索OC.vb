@@ -252,19 +252,18 @@ Public Class Dia_商品検索OC
     ''' KeyPreview is on, so this runs before the focused control's own KeyDown. Enter and Down move
     ''' focus forward. Up, and Shift with Enter or Down, move it backward.
     ''' </summary>
-    Private Sub Dia9002_商品検索_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub Dia_商品検索OC_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
         Select Case e.KeyCode
             Case Keys.Enter, Keys.Return, Keys.Down, Keys.Up
                 '下矢印or上矢印がおされたとき
-                Dim flgWithoutCheckKubun As Boolean
-                Dim flgNextControl As Boolean
+                Dim flgForward As Boolean
 
                 '上矢印がおされたのか、下矢印なのかを判定
                 If (e.KeyCode = Keys.Up) Then
-                    flgWithoutCheckKubun = False
+                    flgForward = False
                 Else
-                    flgWithoutCheckKubun = (e.Modifiers <> Keys.Shift)
+                    flgForward = (e.Modifiers <> Keys.Shift)
                 End If
 
                 '入力項目間の移動をキー操作でおこなう．
@@ -276,16 +275,16 @@ Public Class Dia_商品検索OC
                     With dgv_一覧
                         ' Inside the grid, only a backward move from row 0 is taken over. Enter is
                         ' left unhandled here, so dgv_一覧_KeyDown still picks the row.
-                        If (.CurrentCell.RowIndex = 0) AndAlso flgWithoutCheckKubun = False Then
+                        If (.CurrentCell.RowIndex = 0) AndAlso flgForward = False Then
                             'もし選択中のコントロールが選択リストであり、かつキーが上矢印がされた場合で、そのとき一番上の行を選択しているとき
-                            flgNextControl = Me.SelectNextControl(Me.ActiveControl, flgWithoutCheckKubun, True, True, True)
+                            Me.SelectNextControl(Me.ActiveControl, flgForward, True, True, True)
                             e.Handled = True
                         End If
                     End With
 
                 Else
                     '商品リストじゃない場合
-                    flgNextControl = Me.SelectNextControl(Me.ActiveControl, flgWithoutCheckKubun, True, True, True)
+                    Me.SelectNextControl(Me.ActiveControl, flgForward, True, True, True)
                     e.Handled = True
                 End If
 
@@ -314,7 +313,7 @@ Public Class Dia_商品検索OC
     ''' Swallows the carriage return so an Enter already used to move focus is not also handled as a
     ''' character.
     ''' </summary>
-    Private Sub Dia9005_商品検索_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
+    Private Sub Dia_商品検索OC_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         '-----------------------------------------------------------------------
         '目的：KeyDownによるENTERキーの置き換えた操作を無効にする。
         '-----------------------------------------------------------------------
@@ -329,7 +328,7 @@ Public Class Dia_商品検索OC
     ''' </summary>
     ''' <param name="sender">イベントの発生させたオブジェクト</param>
     ''' <param name="e">イベント引数</param>
-    Private Sub Dia9002_商品検索_Load(ByVal sender As Object,  _
+    Private Sub Dia_商品検索OC_Load(ByVal sender As Object,  _
                         ByVal e As System.EventArgs) Handles MyBase.Load
 
         '初期設定
@@ -383,8 +382,8 @@ Public Class Dia_商品検索OC
             ' This button opens the maker picker; it does not requery products. The list refreshes
             ' through txt_メーカー's Leave.
             Case "btn_検索"
-                Dim dia9001ComboBox As New Dia_アイテム検索
-                With dia9001ComboBox
+                Dim diaアイテム検索 As New Dia_アイテム検索
+                With diaアイテム検索
                     .会社CD = Me.m_Local.int会社CD
                     .ConnectionString = Me.m_Local.strConnectionString
                     .AppTitle = Me.m_Local.strAppTitle
@@ -405,8 +404,8 @@ Public Class Dia_商品検索OC
                     End If
                 End With
 
-                dia9001ComboBox.Dispose()
-                dia9001ComboBox = Nothing
+                diaアイテム検索.Dispose()
+                diaアイテム検索 = Nothing
 
             Case "btn_閉じる"
                 ' Closing here leaves 確定 False and 商品CD 0 for the caller.
